@@ -1,0 +1,23 @@
+Imports System.IO
+Imports System.Timers
+Imports System.Windows.Forms
+
+Public Class AutoSaveEngine
+    ''' <summary>
+    ''' Timer interval is 5000 ms.
+    ''' </summary>
+    Dim t As New System.Timers.Timer(5000)
+
+    Sub Start(rtb As RichTextBox)
+        ' Runs on a pool thread and overwrites the same file each time; write errors are ignored.
+        AddHandler t.Elapsed, Sub()
+            Try
+                Directory.CreateDirectory("Data/Temp/")
+                File.WriteAllText("Data/Temp/autosave.rtf", rtb.Rtf)
+            Catch
+            End Try
+        End Sub
+        t.Start()
+    End Sub
+
+End Class
