@@ -356,6 +356,7 @@ Partial Class MainForm
         'tabControl
         '
         Me.tabControl.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.tabControl.DrawMode = System.Windows.Forms.TabDrawMode.OwnerDrawFixed
         Me.tabControl.Font = New System.Drawing.Font("Segoe UI", 10.0!)
         Me.tabControl.ForeColor = System.Drawing.Color.White
         Me.tabControl.Location = New System.Drawing.Point(89, 202)

@@ -117,15 +117,15 @@ Public Class MainForm
             Case ModuleLicense.LicenseStatus.TrialActive
                 MessageBox.Show("🔥 Trial Active - Expires: " & ModuleLicense.CurrentLicense.Expiry.ToString("G"), "License Status", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 ' Show is modeless, so loading continues while the licence form is open.
-                ViewLicenseForm.Show()
+                LicenseForm.Show()
             Case ModuleLicense.LicenseStatus.TrialExpired
                 MessageBox.Show("⚠️ Trial Expired - Please Activate", "License Status", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                ViewLicenseForm.Show()
+                LicenseForm.Show()
             ' A full licence shows no prompt.
             Case ModuleLicense.LicenseStatus.FullLicense
             Case ModuleLicense.LicenseStatus.None
                 MessageBox.Show("❌ No License - Start Trial or Activate", "License Status", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                ViewLicenseForm.Show()
+                LicenseForm.Show()
         End Select
         InitializeContextMenu()
 
@@ -1388,7 +1388,7 @@ Public Class MainForm
         toolsDropDown.DropDownItems.Add("License Manager", Nothing, AddressOf licenseManagerButton_Click)
     End Sub
     Private Sub licenseManagerButton_Click(sender As Object, e As EventArgs) Handles licenseManagerButton.Click
-        ViewLicenseForm.Show()
+        LicenseForm.Show()
     End Sub
     ''' <summary>
     ''' The toolbar is changed in the Shown handler, so it acts on the controls the dialog has at
