@@ -1282,8 +1282,8 @@ Public Class MainForm
     End Sub
     ''' <summary>
     ''' Session format: the first line is the tab count, then two lines per tab, the title with CRLF
-    ''' turned into a space and the RTF with CRLF turned into {nl}, so each entry stays on one line.
-    ''' LoadSession reads the same layout back.
+    ''' turned into a space and the RTF with its line breaks turned into {nl}, so each entry stays on
+    ''' one line. LoadSession reads the same layout back.
     ''' </summary>
     Private Sub SaveSession()
         Try
@@ -1295,10 +1295,11 @@ Public Class MainForm
                     writer.WriteLine(tab.Text.Replace(vbCrLf, " "))
 
                     ' A tab whose first control is not a RichTextBox still writes an empty line,
-                    ' keeping the two-lines-per-tab layout aligned.
+                    ' keeping the two-lines-per-tab layout aligned. Mono's RTF breaks lines with LF
+                    ' alone.
                     Dim rtb As RichTextBox = TryCast(tab.Controls(0), RichTextBox)
                     If rtb IsNot Nothing Then
-                        writer.WriteLine(rtb.Rtf.Replace(vbCrLf, "{nl}"))
+                        writer.WriteLine(rtb.Rtf.Replace(vbCrLf, "{nl}").Replace(vbLf, "{nl}"))
                     Else
                         writer.WriteLine("")
                     End If
@@ -1400,7 +1401,8 @@ Public Class MainForm
                                   End Sub
     End Sub
     ''' <summary>
-    ''' Walks every descendant and disables the first item of each ToolStrip it finds, at any depth.
+    ''' Walks every descendant and disables the first item of each ToolStrip or ToolBar it finds, at
+    ''' any depth.
     ''' </summary>
     Private Sub DisablePrintRecursive(ByVal ctrl As Control)
         For Each c As Control In ctrl.Controls
@@ -1408,6 +1410,8 @@ Public Class MainForm
                 Dim ts = DirectCast(c, ToolStrip)
                 If ts.Items.Count > 0 Then ts.Items(0).Enabled = False ' disable "Print" button
             End If
+            ' Mono's preview holds a ToolBar in place of the ToolStrip.
+            If TypeOf c Is ToolBar Then DirectCast(c, ToolBar).Buttons(0).Enabled = False
             If c.HasChildren Then DisablePrintRecursive(c)
         Next
     End Sub

@@ -62,27 +62,53 @@ Public MustInherit Class UiTest
     End Function
 
     ''' <summary>
-    ''' Types into the dialog's text box (a file dialog's file name box), then clicks the button.
+    ''' Types into the dialog's text box (an InputBox), then clicks OK.
     ''' </summary>
-    Protected Shared Function Type(text As String, button As String) As Action(Of Form)
+    Protected Shared Function Type(text As String) As Action(Of Form)
         Return Sub(f)
-                   Dim box As Control = Controls(Of TextBox)(f).FirstOrDefault()
-                   If box Is Nothing Then box = Controls(Of ComboBox)(f).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown AndAlso c.GetType() Is GetType(ComboBox))
-                   box.Text = text
-                   Click(button)(f)
+                   Controls(Of TextBox)(f).Single().Text = text
+                   Click("OK")(f)
                End Sub
     End Function
 
     ''' <summary>
-    ''' Starts as the program does once a trial is stored: the licence window opens MainForm.
+    ''' Chooses a file name or a colour in the file or colour dialog behind Mono's dialog form.
     ''' </summary>
-    Protected Function StartMain() As MainForm
-        Assert.True(ModuleLicense.CreateTrial(10080))
+    Protected Function Pick(choice As Object) As Action(Of Form)
+        Return Sub(f)
+                   Dim dialog = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+                   If TypeOf dialog Is FileDialog Then
+                       DirectCast(dialog, FileDialog).FileName = Path.Combine(Folder, CStr(choice))
+                       ' Else closing the form counts as Cancel.
+                       GetType(FileDialog).GetField("disable_form_closed_event", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(dialog, True)
+                   Else
+                       DirectCast(dialog, ColorDialog).Color = DirectCast(choice, Color)
+                   End If
+                   f.DialogResult = DialogResult.OK
+               End Sub
+    End Function
+
+    ''' <summary>
+    ''' Starts as the program does with a stored trial: the licence window opens MainForm.
+    ''' </summary>
+    Protected Function StartMain(Optional trialMinutes As Integer = 10080) As MainForm
+        Assert.True(ModuleLicense.CreateTrial(trialMinutes))
+        Return OpenMain()
+    End Function
+
+    Protected Function OpenMain() As MainForm
         Answering(Sub()
                       Global.RenteNor.My.MyProject.Forms.LicenseForm.Show()
                       Application.DoEvents()
                   End Sub, Click("OK"))
         Return Application.OpenForms.OfType(Of MainForm)().Single()
     End Function
+
+    ''' <summary>
+    ''' Raises a control's event as the user's input would, through its protected On method.
+    ''' </summary>
+    Protected Shared Sub Raise(target As Control, onMethod As String, e As EventArgs)
+        target.GetType().GetMethod(onMethod, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {e})
+    End Sub
 
 End Class
