@@ -9,7 +9,7 @@ Public Class CloudSyncService
     ''' </summary>
     Async Sub Upload(content As String)
         Dim data As New StringContent(content, Encoding.UTF8, "application/json")
-        Await client.PostAsync("https://your-api/upload", data)
+        Await client.PostAsync(My.Settings.CloudUploadUrl, data)
     End Sub
 
 End Class

@@ -43,6 +43,18 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://your-api/upload")> _
+        Public Property CloudUploadUrl() As String
+            Get
+                Return CType(Me("CloudUploadUrl"), String)
+            End Get
+            Set
+                Me("CloudUploadUrl") = value
+            End Set
+        End Property
     End Class
 End Namespace
 

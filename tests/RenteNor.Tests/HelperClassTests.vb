@@ -1,0 +1,83 @@
+Imports System.Net.Sockets
+
+Public Class HelperClassTests
+    Inherits UiTest
+
+    Private Shared Function WaitFor(file As String) As String
+        Dim until = DateTime.Now.AddSeconds(10)
+        While Not (IO.File.Exists(file) AndAlso New FileInfo(file).Length > 0) AndAlso DateTime.Now < until
+            Threading.Thread.Sleep(100)
+        End While
+        Return IO.File.ReadAllText(file)
+    End Function
+
+    <Fact>
+    Sub DocumentManagerSavesNewRtfFilesAndOpensTheChosenOne()
+        Dim manager As New DocumentManager()
+        manager.Save("{\rtf1 one}")
+        Threading.Thread.Sleep(1)
+        manager.Save("{\rtf1 two}")
+        Assert.Equal({"{\rtf1 one}", "{\rtf1 two}"}, Directory.GetFiles("Data/Documents", "doc_*.rtf").OrderBy(Function(f) f).Select(AddressOf File.ReadAllText))
+
+        File.WriteAllText(Path.Combine(Folder, "c.rtf"), "{\rtf1 chosen}")
+        Dim text As String = Nothing
+        Answering(Sub() text = manager.Open(), Pick("c.rtf"))
+        Assert.Equal("{\rtf1 chosen}", text)
+        Answering(Sub() text = manager.Open(), Click("Cancel"))
+        Assert.Equal("", text)
+    End Sub
+
+    <Fact>
+    Sub AutoSaveWritesTheEditorsRtfEveryFiveSeconds()
+        Dim engine As New AutoSaveEngine()
+        Using rtb As New RichTextBox With {.Text = "autosaved"}
+            engine.Start(rtb)
+            Try
+                Assert.Contains("autosaved", WaitFor("Data/Temp/autosave.rtf"))
+            Finally
+                DirectCast(GetType(AutoSaveEngine).GetField("t", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(engine), Timers.Timer).Dispose()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Sub EncryptionEngineGivesBase64AesDependingOnKeyAndText()
+        Dim engine As New EncryptionEngine()
+        Dim cipher = engine.Encrypt("text", "key")
+        Assert.Equal(16, Convert.FromBase64String(cipher).Length)
+        Assert.Equal(cipher, engine.Encrypt("text", "key"))
+        Assert.NotEqual(cipher, engine.Encrypt("text", "other key"))
+        Assert.NotEqual(cipher, engine.Encrypt("next", "key"))
+    End Sub
+
+    <Fact>
+    Sub FormattingSetsTheSelectionFontAndExporterWritesEncodedHtml()
+        Using rtb As New RichTextBox With {.Text = "a <b> & c"}
+            rtb.Select(2, 3)
+            Formatting.ApplyFont(rtb, FontFamily.GenericSerif.Name, 20, "Bold Italic")
+            Assert.Equal(New Font(FontFamily.GenericSerif, 20, FontStyle.Bold Or FontStyle.Italic), rtb.SelectionFont)
+            Formatting.ApplyFont(rtb, FontFamily.GenericSerif.Name, 20, "Heavy")
+            Assert.Equal(FontStyle.Regular, rtb.SelectionFont.Style)
+
+            Exporter.ExportToHtml(rtb, "out.html")
+            Assert.Equal("<html><body><pre>a &lt;b&gt; &amp; c</pre></body></html>", File.ReadAllText("out.html"))
+        End Using
+    End Sub
+
+    <Fact>
+    Sub CloudSyncPostsTheContentToTheUploadAddress()
+        Dim free As New TcpListener(Net.IPAddress.Loopback, 0)
+        free.Start()
+        Dim port = DirectCast(free.LocalEndpoint, Net.IPEndPoint).Port
+        free.Stop()
+        Dim stub = UploadStub.Start(port, "uploads")
+        Try
+            Global.RenteNor.My.MySettings.Default.CloudUploadUrl = "http://127.0.0.1:" & port & "/upload"
+            Call New CloudSyncService().Upload("{""doc"":""hello""}")
+            Assert.Equal("{""doc"":""hello""}", WaitFor("uploads/upload-1.json"))
+        Finally
+            stub.Stop()
+        End Try
+    End Sub
+
+End Class
