@@ -142,7 +142,10 @@ Public Class MainFormTests
     Sub InsertColumnsTableAndImage()
         Dim rtb = NewDocument("")
         Answering(AddressOf Item(main.insertDropDown, "Columns").PerformClick, Type("4"))
-        Assert.StartsWith("Col 1" & vbTab & "Col 2" & vbTab & "Col 3" & vbTab & "Col 4", rtb.Text)
+        Assert.StartsWith("Col 1" & vbTab & "Col 2" & vbTab & "Col 3" & vbTab & "Col 4" & vbCr, rtb.Text)
+        rtb.Text = ""
+        Answering(AddressOf Item(main.insertDropDown, "Columns").PerformClick, Type("none"))
+        Assert.StartsWith("Col 1" & vbTab & "Col 2" & vbTab & "Col 3" & vbCr, rtb.Text)
 
         rtb.Text = ""
         Answering(AddressOf Item(main.insertDropDown, "Table").PerformClick, Type("2"), Type("3"))
@@ -172,6 +175,9 @@ Public Class MainFormTests
         Answering(Sub() result = Encryption.Decrypt("not base64!"), Click("OK"))
         Assert.Equal("", result)
         Assert.Equal("Decryption failed: Input is not valid Base64.", Seen.Last())
+        Answering(Sub() result = Encryption.Decrypt(Convert.ToBase64String(New Byte(15) {})), Click("OK"))
+        Assert.Equal("", result)
+        Assert.Equal("Decryption failed: Invalid key or corrupted data.", Seen.Last())
     End Sub
 
     <Fact>
@@ -188,7 +194,7 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Sub MarginSlidersSnapShowTheirValueAndSetIndents()
+    Sub MarginSlidersSnapShowTheirValueAndMoveTheRulerMarks()
         NewDocument("text")
         main.leftMarginTrackBar.Value = 53
         Raise(main.leftMarginTrackBar, "OnScroll", EventArgs.Empty)
