@@ -94,7 +94,8 @@ Public Class MainFormTests
         Dim rtb = NewDocument("plain bold")
         Dim before = rtb.SelectionFont
         rtb.Select(6, 4)
-        Dim family = FontFamily.GenericSerif.Name
+        ' A family other than the combo's and the editor's, so the family handler runs on any font list.
+        Dim family = main.fontCombo.Items.Cast(Of String)().First(Function(f) f <> CStr(main.fontCombo.SelectedItem) AndAlso f <> before.FontFamily.Name)
         main.fontCombo.SelectedItem = family
         main.fontSizeCombo.SelectedItem = 20
         main.styleCombo.SelectedItem = "Bold"
@@ -184,11 +185,19 @@ Public Class MainFormTests
     Sub PrintShowsPremiumMessageThenPreviewWithoutPrinting()
         NewDocument("page")
         Dim printEnabled As Boolean = True
-        Answering(AddressOf Item(main.fileDropDown, "Print").PerformClick, Click("OK"), Click("OK"),
-                  Sub(preview)
-                      printEnabled = Controls(Of ToolBar)(preview).Single().Buttons(0).Enabled
-                      preview.Close()
-                  End Sub)
+        Dim preview As Form = Nothing
+        ' Mono's "No printers are installed." box, raised by the preview's first paint, and the preview
+        ' come in either order: each is answered by what it is, and the preview is closed after both.
+        Dim reply As Action(Of Form) = Sub(dialog)
+                                           If TypeOf dialog Is PrintPreviewDialog Then
+                                               preview = dialog
+                                               printEnabled = Controls(Of ToolBar)(dialog).Single().Buttons(0).Enabled
+                                           Else
+                                               Click("OK")(dialog)
+                                           End If
+                                           If Seen.Count = 4 Then preview.Close()
+                                       End Sub
+        Answering(AddressOf Item(main.fileDropDown, "Print").PerformClick, Click("OK"), reply, reply)
         Assert.Equal("🔒 Printing is a premium feature.", Seen(1))
         Assert.False(printEnabled)
     End Sub
