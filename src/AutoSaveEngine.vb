@@ -9,7 +9,9 @@ Public Class AutoSaveEngine
     Dim t As New System.Timers.Timer(5000)
 
     Sub Start(rtb As RichTextBox)
-        ' Runs on a pool thread and overwrites the same file each time; write errors are ignored.
+        ' Runs on the editor's own thread and overwrites the same file each time; write errors are
+        ' ignored.
+        t.SynchronizingObject = rtb
         AddHandler t.Elapsed, Sub()
             Try
                 Directory.CreateDirectory("Data/Temp/")

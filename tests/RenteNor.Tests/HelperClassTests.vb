@@ -6,6 +6,7 @@ Public Class HelperClassTests
     Private Shared Function WaitFor(file As String) As String
         Dim until = DateTime.Now.AddSeconds(10)
         While Not (IO.File.Exists(file) AndAlso New FileInfo(file).Length > 0) AndAlso DateTime.Now < until
+            Application.DoEvents()
             Threading.Thread.Sleep(100)
         End While
         Return IO.File.ReadAllText(file)
@@ -28,14 +29,19 @@ Public Class HelperClassTests
     End Sub
 
     <Fact>
-    Sub AutoSaveWritesTheEditorsRtfEveryFiveSeconds()
+    Sub AutoSaveWritesTheEditorsRtfEveryFiveSecondsOnItsThread()
         Dim engine As New AutoSaveEngine()
         Using rtb As New RichTextBox With {.Text = "autosaved"}
+            rtb.CreateControl()
             engine.Start(rtb)
+            Dim timer = DirectCast(GetType(AutoSaveEngine).GetField("t", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(engine), Timers.Timer)
+            Dim elapsedOn As Threading.Thread = Nothing
+            AddHandler timer.Elapsed, Sub() elapsedOn = Threading.Thread.CurrentThread
             Try
                 Assert.Contains("autosaved", WaitFor("Data/Temp/autosave.rtf"))
+                Assert.Same(Threading.Thread.CurrentThread, elapsedOn)
             Finally
-                DirectCast(GetType(AutoSaveEngine).GetField("t", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(engine), Timers.Timer).Dispose()
+                timer.Dispose()
             End Try
         End Using
     End Sub
@@ -65,7 +71,7 @@ Public Class HelperClassTests
     End Sub
 
     <Fact>
-    Sub CloudSyncPostsTheContentToTheUploadAddress()
+    Sub CloudSyncPostsTheContentToTheUploadAddressAndTellsAFailure()
         Dim free As New TcpListener(Net.IPAddress.Loopback, 0)
         free.Start()
         Dim port = DirectCast(free.LocalEndpoint, Net.IPEndPoint).Port
@@ -78,6 +84,30 @@ Public Class HelperClassTests
         Finally
             stub.Stop()
         End Try
+
+        ' Nothing listens now, then the server answers with an error status: each is told.
+        Dim uploadFailing = Sub() Answering(Sub()
+                                                Dim told = Seen.Count + 1, until = DateTime.Now.AddSeconds(10)
+                                                Call New CloudSyncService().Upload("{}")
+                                                While Seen.Count < told AndAlso DateTime.Now < until
+                                                    Application.DoEvents()
+                                                End While
+                                            End Sub, Click("OK"))
+        uploadFailing()
+        Dim server As New Net.HttpListener()
+        server.Prefixes.Add("http://127.0.0.1:" & port & "/")
+        server.Start()
+        server.BeginGetContext(Sub(r)
+                                   Dim response = server.EndGetContext(r).Response
+                                   response.StatusCode = 500
+                                   response.Close()
+                               End Sub, Nothing)
+        Try
+            uploadFailing()
+        Finally
+            server.Stop()
+        End Try
+        Assert.Equal(2, Seen.Where(Function(s) s.StartsWith("Upload failed: ")).Count())
     End Sub
 
 End Class
