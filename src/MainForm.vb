@@ -493,14 +493,20 @@ Public Class MainForm
             End If
             If ofd.ShowDialog() = DialogResult.OK Then
                 Dim rtb = editorManager.CreateDocument(Path.GetFileName(ofd.FileName))
-                Select Case Path.GetExtension(ofd.FileName).ToLower()
-                    Case ".rtf"
-                        rtb.LoadFile(ofd.FileName, RichTextBoxStreamType.RichText)
-                    Case ".txt"
-                        rtb.Text = File.ReadAllText(ofd.FileName)
-                    Case Else
-                        MessageBox.Show("Unsupported format.") : Return
-                End Select
+                ' A file that can't be read closes the tab made for it.
+                Try
+                    Select Case Path.GetExtension(ofd.FileName).ToLower()
+                        Case ".rtf"
+                            rtb.LoadFile(ofd.FileName, RichTextBoxStreamType.RichText)
+                        Case ".txt"
+                            rtb.Text = File.ReadAllText(ofd.FileName)
+                        Case Else
+                            Throw New NotSupportedException("Unsupported format.")
+                    End Select
+                Catch ex As Exception
+                    editorManager.CloseDocument(tabControl.SelectedTab)
+                    MessageBox.Show(ex.Message) : Return
+                End Try
                 InitializeEditor(rtb)
                 ' Keys use SelectedTab, so this relies on the new document's tab being the
                 ' selected one.
@@ -574,40 +580,45 @@ Public Class MainForm
             End If
         End If
 
-        Select Case ext
-            Case ".rtf"
-                rtb.SaveFile(filePath, RichTextBoxStreamType.RichText)
-            Case ".txt"
-                File.WriteAllText(filePath, rtb.Text)
-            Case ".pdf"
-                ' 1. Warn user that PDF is not editable
-                Dim answer = MessageBox.Show(
-                    "⚠️ PDF is not editable." & vbCrLf &
-                    "Would you like to save an editable RTF backup?",
-                    "LanvoRia Protection",
-                    MessageBoxButtons.YesNo,
-                    MessageBoxIcon.Warning)
+        ' A file that can't be written is reported and leaves the tab as it was.
+        Try
+            Select Case ext
+                Case ".rtf"
+                    rtb.SaveFile(filePath, RichTextBoxStreamType.RichText)
+                Case ".txt"
+                    File.WriteAllText(filePath, rtb.Text)
+                Case ".pdf"
+                    ' 1. Warn user that PDF is not editable
+                    Dim answer = MessageBox.Show(
+                        "⚠️ PDF is not editable." & vbCrLf &
+                        "Would you like to save an editable RTF backup?",
+                        "LanvoRia Protection",
+                        MessageBoxButtons.YesNo,
+                        MessageBoxIcon.Warning)
 
-                ' The backup is written before the PDF, from the same editor content.
-                If answer = DialogResult.Yes Then
-                    ' 2. Prompt to save backup RTF
-                    Using sfd As New SaveFileDialog()
-                        sfd.Filter = "Rich Text|*.rtf"
-                        sfd.FileName = Path.GetFileNameWithoutExtension(filePath) & "_backup.rtf"
-                        If sfd.ShowDialog() = DialogResult.OK Then
-                            rtb.SaveFile(sfd.FileName, RichTextBoxStreamType.RichText)
-                        End If
-                    End Using
-                End If
+                    ' The backup is written before the PDF, from the same editor content.
+                    If answer = DialogResult.Yes Then
+                        ' 2. Prompt to save backup RTF
+                        Using sfd As New SaveFileDialog()
+                            sfd.Filter = "Rich Text|*.rtf"
+                            sfd.FileName = Path.GetFileNameWithoutExtension(filePath) & "_backup.rtf"
+                            If sfd.ShowDialog() = DialogResult.OK Then
+                                rtb.SaveFile(sfd.FileName, RichTextBoxStreamType.RichText)
+                            End If
+                        End Using
+                    End If
 
-                ' 3. Save PDF (non-editable)
-                SaveAsPDF(filePath, rtb)
-            Case Else
-                MessageBox.Show("Unsupported format.") : Return
-        End Select
+                    ' 3. Save PDF (non-editable)
+                    If Not SaveAsPDF(filePath, rtb) Then Return
+                Case Else
+                    MessageBox.Show("Unsupported format.") : Return
+            End Select
+        Catch ex As Exception
+            MessageBox.Show("Error saving file: " & ex.Message) : Return
+        End Try
 
-        ' SaveAsPDF reports its own errors, so this point is reached whether or not the PDF was
-        ' written. Callers pass the active editor, so SelectedTab is its tab.
+        ' Reached only when the file was written. Callers pass the active editor, so SelectedTab is
+        ' its tab.
         Dim t = tabControl.SelectedTab
         unsavedTabs(t) = False
         t.Text = Path.GetFileName(filePath)
@@ -635,9 +646,9 @@ Public Class MainForm
 
         ''' <summary>
         ''' Prints the active text to the given path through the system PDF printer. Failures are
-        ''' reported here and not rethrown, so the caller carries on.
+        ''' reported here and not rethrown; the result tells the caller whether the PDF was written.
         ''' </summary>
-        Private Sub SaveAsPDF(filePath As String, rtb As RichTextBox)
+        Private Function SaveAsPDF(filePath As String, rtb As RichTextBox) As Boolean
             printCharIndex = 0
 
             Dim doc As New PrintDocument()
@@ -652,10 +663,12 @@ Public Class MainForm
 
             Try
                 doc.Print()
+                Return True
             Catch ex As Exception
                 MessageBox.Show("PDF export failed: " & ex.Message)
+                Return False
             End Try
-        End Sub
+        End Function
 
     Private Sub undoButton_Click(sender As Object, e As EventArgs) Handles undoButton.Click
         Dim rtb = GetEditor()
@@ -1010,8 +1023,15 @@ Public Class MainForm
             ofd.Filter = "Images|*.png;*.jpg;*.bmp"
             If ofd.ShowDialog() = DialogResult.OK Then
                 ' Insertion goes through the clipboard, so the user's clipboard content is
-                ' replaced by the image.
-                Clipboard.SetImage(Image.FromFile(ofd.FileName))
+                ' replaced by a copy of the image, and the file is let go; a file that is no image
+                ' is reported.
+                Try
+                    Using img = Image.FromFile(ofd.FileName)
+                        Clipboard.SetImage(New Bitmap(img))
+                    End Using
+                Catch ex As Exception
+                    MessageBox.Show("Error inserting image: " & ex.Message) : Return
+                End Try
                 rtb.Paste()
                 unsavedTabs(tabControl.SelectedTab) = True
             End If

@@ -42,6 +42,13 @@ Public Class MainFormTests
         Answering(AddressOf Item(main.fileDropDown, "Open").PerformClick, Pick("b.txt"))
         Assert.Equal({"a.rtf", "b.txt"}, main.tabControl.TabPages.Cast(Of TabPage).Select(Function(t) t.Text))
         Assert.Equal("{\b plain}", Editor().Text)
+
+        ' A malformed RTF and an unsupported format are told and leave no tab behind.
+        File.WriteAllText(Path.Combine(Folder, "c.rtf"), "{\rtf1 \'zz}")
+        Answering(AddressOf Item(main.fileDropDown, "Open").PerformClick, Pick("c.rtf"), Click("OK"))
+        Answering(AddressOf Item(main.fileDropDown, "Open").PerformClick, Pick("d.doc"), Click("OK"))
+        Assert.Equal("Unsupported format.", Seen.Last())
+        Assert.Equal(2, main.tabControl.TabCount)
     End Sub
 
     <Fact>
@@ -62,6 +69,11 @@ Public Class MainFormTests
         Assert.Equal("🔒 Premium required for this format.", Seen.Last())
         Assert.False(File.Exists(Path.Combine(Folder, "c.pdf")))
         Assert.Equal(5, Seen.Count)
+
+        ' A file that can't be written is told, and the tab stays as it was.
+        SaveAs("no such folder/d.txt", Click("OK"))
+        Assert.StartsWith("Error saving file: ", Seen.Last())
+        Assert.Equal("a.txt", main.tabControl.SelectedTab.Text)
     End Sub
 
     <Fact>
@@ -161,6 +173,10 @@ Public Class MainFormTests
         Answering(AddressOf Item(main.insertDropDown, "Image").PerformClick, Pick("p.png"))
         ' Mono's RichTextBox shows no pictures: the image is seen on its way, in the clipboard.
         Assert.True(Clipboard.ContainsImage())
+
+        File.WriteAllText(Path.Combine(Folder, "q.png"), "no image")
+        Answering(AddressOf Item(main.insertDropDown, "Image").PerformClick, Pick("q.png"), Click("OK"))
+        Assert.StartsWith("Error inserting image: ", Seen.Last())
     End Sub
 
     <Fact>
