@@ -18,12 +18,13 @@ Public Class DocumentManager
     End Sub
 
     Function Open() As String
-        Dim ofd As New OpenFileDialog()
-        ofd.Filter = "RTF Files|*.rtf"
+        Using ofd As New OpenFileDialog()
+            ofd.Filter = "RTF Files|*.rtf"
 
-        If ofd.ShowDialog() = DialogResult.OK Then
-            Return File.ReadAllText(ofd.FileName)
-        End If
+            If ofd.ShowDialog() = DialogResult.OK Then
+                Return File.ReadAllText(ofd.FileName)
+            End If
+        End Using
 
         ' An empty string means the dialog was cancelled.
         Return ""

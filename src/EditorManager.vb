@@ -43,6 +43,7 @@ Public Class EditorManager
     Sub CloseDocument(tab As TabPage)
         If tab IsNot Nothing Then
             _tabControl.TabPages.Remove(tab)
+            tab.Dispose()
         End If
     End Sub
 

@@ -467,6 +467,7 @@ Public Class MainForm
 
                 editorManager.CloseDocument(tab)
                 unsavedTabs.Remove(tab)
+                tabFilePaths.Remove(tab)
                 Exit For
             End If
         Next
@@ -935,7 +936,8 @@ Public Class MainForm
         Dim rtb = GetEditor()
         If rtb Is Nothing Then Return
 
-        Dim columnCount = GetNumberInput("Columns", "Enter number of columns:", 3)
+        ' The editor takes at most 32 tab stops.
+        Dim columnCount = Math.Min(GetNumberInput("Columns", "Enter number of columns:", 3), 32)
         If columnCount <= 0 Then Return
 
         Dim leftIndent As Integer = rtb.SelectionIndent
@@ -1040,21 +1042,22 @@ Public Class MainForm
     Private Sub printButton_Click(sender As Object, e As EventArgs) Handles printButton.Click
         ' PrintPage resumes from this index, so each job starts at the first character.
         printCharIndex = 0
-        Dim preview As New PrintPreviewDialog()
-        ' printDoc is reused across clicks; removing before adding keeps exactly one PrintPage
-        ' subscription, so pages are not rendered twice.
-        RemoveHandler printDoc.PrintPage, AddressOf PrintPage
-        AddHandler printDoc.PrintPage, AddressOf PrintPage
-        preview.Document = printDoc
+        Using preview As New PrintPreviewDialog()
+            ' printDoc is reused across clicks; removing before adding keeps exactly one PrintPage
+            ' subscription, so pages are not rendered twice.
+            RemoveHandler printDoc.PrintPage, AddressOf PrintPage
+            AddHandler printDoc.PrintPage, AddressOf PrintPage
+            preview.Document = printDoc
 
-        ' Without a full licence the preview still opens, but its print button is disabled once
-        ' the dialog is shown.
-        If ModuleLicense.CurrentStatus <> ModuleLicense.LicenseStatus.FullLicense Then
-            MessageBox.Show("🔒 Printing is a premium feature.", "Dravoto License", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-            DisablePreviewPrint(preview)
-        End If
+            ' Without a full licence the preview still opens, but its print button is disabled once
+            ' the dialog is shown.
+            If ModuleLicense.CurrentStatus <> ModuleLicense.LicenseStatus.FullLicense Then
+                MessageBox.Show("🔒 Printing is a premium feature.", "Dravoto License", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                DisablePreviewPrint(preview)
+            End If
 
-        preview.ShowDialog()
+            preview.ShowDialog()
+        End Using
     End Sub
     ''' <summary>
     ''' Renders one page of the active editor through EM_FORMATRANGE, continuing from
@@ -1222,8 +1225,9 @@ Public Class MainForm
         Next
     End Sub
     Private Sub aboutButton_Click(sender As Object, e As EventArgs) Handles aboutButton.Click
-        Dim aboutDialog As New AboutForm()
-        aboutDialog.ShowDialog()
+        Using aboutDialog As New AboutForm()
+            aboutDialog.ShowDialog()
+        End Using
     End Sub
     ''' <summary>
     ''' Sizes the active editor to the default paper less the slider margins and centres it in the
