@@ -3,12 +3,19 @@ Imports System.Net.Sockets
 Public Class HelperClassTests
     Inherits UiTest
 
-    Private Shared Function WaitFor(file As String) As String
+    ''' <summary>
+    ''' Pumps the test thread's messages until done, for at most ten seconds.
+    ''' </summary>
+    Private Shared Sub WaitUntil(done As Func(Of Boolean))
         Dim until = DateTime.Now.AddSeconds(10)
-        While Not (IO.File.Exists(file) AndAlso New FileInfo(file).Length > 0) AndAlso DateTime.Now < until
+        While Not done() AndAlso DateTime.Now < until
             Application.DoEvents()
             Threading.Thread.Sleep(100)
         End While
+    End Sub
+
+    Private Shared Function WaitFor(file As String) As String
+        WaitUntil(Function() IO.File.Exists(file) AndAlso New FileInfo(file).Length > 0)
         Return IO.File.ReadAllText(file)
     End Function
 
@@ -87,11 +94,9 @@ Public Class HelperClassTests
 
         ' Nothing listens now, then the server answers with an error status: each is told.
         Dim uploadFailing = Sub() Answering(Sub()
-                                                Dim told = Seen.Count + 1, until = DateTime.Now.AddSeconds(10)
+                                                Dim told = Seen.Count + 1
                                                 Call New CloudSyncService().Upload("{}")
-                                                While Seen.Count < told AndAlso DateTime.Now < until
-                                                    Application.DoEvents()
-                                                End While
+                                                WaitUntil(Function() Seen.Count >= told)
                                             End Sub, Click("OK"))
         uploadFailing()
         Dim server As New Net.HttpListener()
