@@ -1071,8 +1071,8 @@ Public Class MainForm
         If printCharIndex >= rtb.TextLength Then printCharIndex = 0 ' Reset for preview
 
         ' Margin slider values (in pixels)
-        Dim marginLeftSlider As Integer = topMarginTrackBar.Value
-        Dim marginRightSlider As Integer = bottomMarginTrackBar.Value
+        Dim marginTopSlider As Integer = topMarginTrackBar.Value
+        Dim marginBottomSlider As Integer = bottomMarginTrackBar.Value
 
         ' Convert margins to twips (1 px = ~14.4 twips)
         Dim conversionFactor As Single = 14.4F
@@ -1083,8 +1083,8 @@ Public Class MainForm
         ' twips, so each unit is 14.4 twips; a slider value of 50 gives 720 twips, half an inch.
         ' Top comes from the top slider and bottom from the bottom slider; left and right span the
         ' full page width.
-        rc.Top = CInt(marginLeftSlider * conversionFactor)
-        rc.Bottom = CInt((e.PageBounds.Height - marginRightSlider) * conversionFactor)
+        rc.Top = CInt(marginTopSlider * conversionFactor)
+        rc.Bottom = CInt((e.PageBounds.Height - marginBottomSlider) * conversionFactor)
         rc.Left = 0
         rc.Right = CInt(e.PageBounds.Width * conversionFactor)
 
@@ -1242,14 +1242,14 @@ Public Class MainForm
         Dim doc = New PrintDocument()
         Dim pageSetup = doc.DefaultPageSettings
 
-        Dim widthPoints = pageSetup.PaperSize.Width / 100.0F
-        Dim heightPoints = pageSetup.PaperSize.Height / 100.0F
+        Dim widthInches = pageSetup.PaperSize.Width / 100.0F
+        Dim heightInches = pageSetup.PaperSize.Height / 100.0F
 
         Dim g = editor.CreateGraphics()
         Dim pixelsPerInchX = g.DpiX
         Dim pixelsPerInchY = g.DpiY
-        Dim pageWidthPixels = CInt(widthPoints * pixelsPerInchX)
-        Dim pageHeightPixels = CInt(heightPoints * pixelsPerInchY)
+        Dim pageWidthPixels = CInt(widthInches * pixelsPerInchX)
+        Dim pageHeightPixels = CInt(heightInches * pixelsPerInchY)
         g.Dispose()
 
         Dim marginLeft = leftMarginTrackBar.Value
