@@ -620,9 +620,9 @@ Public Class MainForm
 
         ' Reached only when the file was written. Callers pass the active editor, so SelectedTab is
         ' its tab.
-        Dim t = tabControl.SelectedTab
-        unsavedTabs(t) = False
-        t.Text = Path.GetFileName(filePath)
+        Dim tab = tabControl.SelectedTab
+        unsavedTabs(tab) = False
+        tab.Text = Path.GetFileName(filePath)
     End Sub
 
     ''' <summary>

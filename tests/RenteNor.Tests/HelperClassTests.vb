@@ -41,7 +41,7 @@ Public Class HelperClassTests
         Using rtb As New RichTextBox With {.Text = "autosaved"}
             rtb.CreateControl()
             engine.Start(rtb)
-            Dim timer = DirectCast(GetType(AutoSaveEngine).GetField("t", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(engine), Timers.Timer)
+            Dim timer = DirectCast(GetType(AutoSaveEngine).GetField("saveTimer", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(engine), Timers.Timer)
             Dim elapsedOn As Threading.Thread = Nothing
             AddHandler timer.Elapsed, Sub() elapsedOn = Threading.Thread.CurrentThread
             Try
