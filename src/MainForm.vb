@@ -411,7 +411,7 @@ Public Class MainForm
         Dim snap As Integer = 5
 
         Dim bar = DirectCast(sender, TrackBar)
-        Dim newValue = CInt(Math.Round((bar.Value) / snap) * snap)
+        Dim newValue = CInt(Math.Round(bar.Value / snap) * snap)
 
         ' Clamping keeps the assignment inside Minimum..Maximum, where the TrackBar setter would
         ' otherwise throw.
@@ -589,7 +589,7 @@ Public Class MainForm
                 Case ".txt"
                     File.WriteAllText(filePath, rtb.Text)
                 Case ".pdf"
-                    ' 1. Warn user that PDF is not editable
+                    ' Warn user that PDF is not editable
                     Dim answer = MessageBox.Show(
                         "⚠️ PDF is not editable." & vbCrLf &
                         "Would you like to save an editable RTF backup?",
@@ -599,7 +599,7 @@ Public Class MainForm
 
                     ' The backup is written before the PDF, from the same editor content.
                     If answer = DialogResult.Yes Then
-                        ' 2. Prompt to save backup RTF
+                        ' Prompt to save backup RTF
                         Using sfd As New SaveFileDialog()
                             sfd.Filter = "Rich Text|*.rtf"
                             sfd.FileName = Path.GetFileNameWithoutExtension(filePath) & "_backup.rtf"
@@ -609,7 +609,7 @@ Public Class MainForm
                         End Using
                     End If
 
-                    ' 3. Save PDF (non-editable)
+                    ' Save PDF (non-editable)
                     If Not SaveAsPDF(filePath, rtb) Then Return
                 Case Else
                     MessageBox.Show("Unsupported format.") : Return
@@ -1238,7 +1238,6 @@ Public Class MainForm
         Dim editor = GetEditor()
         If editor Is Nothing Then Return
 
-        Dim ps = New PrinterSettings()
         Dim doc = New PrintDocument()
         Dim pageSetup = doc.DefaultPageSettings
 
